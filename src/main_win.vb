@@ -4,7 +4,7 @@ Public Class main_win
     'define mem
     Private Const Process_All_Access As Integer = (&H1F0000 Or &H100000 Or &HFFF)
 
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, _
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, _
         ByVal lpWindowName As String) As Integer
 
     Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As Integer, _
