@@ -13,9 +13,10 @@ int OpenProcess(int access, int inherit, int pid) {
 }
 
 int ReadProcessMemory(int handle, int address, void *buffer, int size, int *read) {
-    ssize_t n = pread(handle, buffer, size, (unsigned int)address);
+    ssize_t n = handle ? pread(handle, buffer, size, (unsigned int)address) : -1;
     if (read) *read = n < 0 ? 0 : (int)n;
     return n == size;
 }
 
-int CloseHandle(int handle) { return close(handle) == 0; }
+/* Handle 0 is no handle, as on Windows. */
+int CloseHandle(int handle) { return handle && close(handle) == 0; }
