@@ -9,7 +9,7 @@ Module HID
         ByVal lpBuffer() As Byte, _
         ByVal nLength As Integer) As Integer
 
-    Public Declare Function HID_CloseDevice Lib "hiddevice" (ByVal hWnd As IntPtr) As Integer
+    Public Declare Function HID_CloseDevice Lib "hiddevice" (ByVal hDevice As Integer) As Integer
 
     Public Declare Function HID_DeviceTest Lib "hiddevice" (ByVal pid As Integer, _
         ByVal vid As Integer, _

@@ -102,7 +102,7 @@ Public Class main_win
     End Sub
 
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        res = HID_CloseDevice(Me.Handle)
+        res = HID_CloseDevice(Handless)
         ' clear opens the device again through OnWrite, so it still reaches the display after this
         ' close.
         clear()
@@ -111,6 +111,7 @@ Public Class main_win
     ''' Reopens the device on every byte, and if it is not found the byte is dropped.
     ''' </summary>
     Public Sub OnWrite()
+        Dim Handless As Integer
         Handless = HID_OpenDevice(pid, vid, ver, ind)
         If Handless = 0 Then
             Exit Sub
@@ -118,7 +119,7 @@ Public Class main_win
             Buffer(0) = 0
             Buffer(1) = CByte(OUT)
             res = HID_WriteDevice(Handless, Buffer, Buffer.Length)
-            res = HID_CloseDevice(Me.Handle)
+            res = HID_CloseDevice(Handless)
         End If
     End Sub
     Public Sub test()

@@ -1,6 +1,7 @@
 /* Stand-in for the USB HID display's library (hiddevice). A display with VID v and PID p is plugged
    in while the file vvvv_pppp exists in the folder $HID_DEVICES; each report written to it is
    appended to that file as one line of decimal bytes. */
+#include <fcntl.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <unistd.h>
@@ -18,22 +19,21 @@ int HID_DeviceTest(int pid, int vid, short ver, short ind) {
     return plugged(path, vid, pid);
 }
 
-/* The handle holds the VID and PID; 0 when the display is not plugged in. */
+/* The handle is the display's file, opened until HID_CloseDevice; 0 when it is not plugged in. */
 int HID_OpenDevice(int pid, int vid, short ver, short ind) {
     char path[4096];
-    return plugged(path, vid, pid) ? (int)((unsigned int)vid << 16 | (pid & 0xffff)) : 0;
+    int handle;
+    if (!plugged(path, vid, pid) || (handle = open(path, O_WRONLY | O_APPEND)) < 0) return 0;
+    return handle;
 }
 
 int HID_WriteDevice(int handle, const unsigned char *buffer, int length) {
-    char path[4096];
-    FILE *file;
-    int i;
-    if (!plugged(path, (unsigned int)handle >> 16, handle) || !(file = fopen(path, "a"))) return 0;
-    for (i = 0; i < length; i++) fprintf(file, i ? " %u" : "%u", buffer[i]);
-    fputc('\n', file);
-    fclose(file);
-    return 1;
+    char line[4 * length + 1];
+    int i, size = 0;
+    for (i = 0; i < length; i++) size += sprintf(line + size, i ? " %u" : "%u", buffer[i]);
+    line[size++] = '\n';
+    return write(handle, line, size) == size;
 }
 
-/* Holds nothing open. */
-int HID_CloseDevice(void *window) { return 1; }
+/* 0 is no handle. */
+int HID_CloseDevice(int handle) { return handle > 0 && close(handle) == 0; }

@@ -73,6 +73,11 @@ Public Class MainWinTests
         Try
             Assert.True(Shows(win, "Label1", "042"))
             Assert.True(Received("0 0", "0 48", "0 52", "0 50"))
+            ' Each report closes the device again: a hundred ticks leave no more files open.
+            Dim open = Directory.GetFileSystemEntries("/proc/self/fd").Length
+            Dim sent = File.ReadAllLines(display).Length
+            Assert.True(Until(Function() File.ReadAllLines(display).Length > sent + 400))
+            Assert.InRange(Directory.GetFileSystemEntries("/proc/self/fd").Length, 0, open + 50)
             game.StandardInput.WriteLine(300)
             Assert.True(Shows(win, "Label1", "300"))
             Assert.True(Received("0 0", "0 51", "0 48", "0 48"))
