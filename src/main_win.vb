@@ -72,17 +72,17 @@ Public Class main_win
 
     End Function
     Private Function ReadMemory(ByRef WindowName As String, ByRef Adress As Integer)
-        Dim Success, ProcessHandle, ProcessID As Integer
+        Dim WindowHandle, ProcessHandle, ProcessID As Integer
         Dim ret As Object
         ' Four characters hold the four raw bytes of the value.
         Dim DataBuffer As New VB6.FixedLengthString(4)
         ' With no class name, the window is matched only by its exact title.
-        Success = FindWindow(Nothing, WindowName)
-        If Success = 0 Then
+        WindowHandle = FindWindow(Nothing, WindowName)
+        If WindowHandle = 0 Then
             Exit Function
         Else
 
-            GetWindowThreadProcessId(Success, ProcessID)
+            GetWindowThreadProcessId(WindowHandle, ProcessID)
             ' A new handle is opened on every read and closed at the end.
             ProcessHandle = OpenProcess(Process_All_Access, 0, ProcessID)
             ReadProcessMemory(ProcessHandle, Adress, DataBuffer.Value, 4, 0)
