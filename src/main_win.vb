@@ -36,7 +36,7 @@ Public Class main_win
     Dim Handless, res As Integer
     Dim Buffer(1) As Byte
     Dim incoming, i As Integer
-    Dim word1, word2 As String
+    Dim digit, digits As String
     Dim chr As Byte
     Dim OUT As Integer = 0
 
@@ -134,11 +134,11 @@ Public Class main_win
     Public Sub clear()
         OUT = 0
         OnWrite()
-        word2 = "000"
+        digits = "000"
         For i = 1 To 3
-            word1 = Mid(word2, i, 1)
-            If word1 = "" Then word1 = "0"
-            chr = Asc(word1)
+            digit = Mid(digits, i, 1)
+            If digit = "" Then digit = "0"
+            chr = Asc(digit)
             OUT = chr
             OnWrite()
         Next
@@ -148,12 +148,12 @@ Public Class main_win
         OUT = 0
         OnWrite()
         ' Pads to three digits, so 42 becomes "042" and sends bytes 48, 52 and 50.
-        word2 = Format(incoming, "000")
-        Label1.Text = word2
+        digits = Format(incoming, "000")
+        Label1.Text = digits
         For i = 1 To 3
-            word1 = Mid(word2, i, 1)
-            If word1 = "" Then word1 = "0"
-            chr = Asc(word1)
+            digit = Mid(digits, i, 1)
+            If digit = "" Then digit = "0"
+            chr = Asc(digit)
             OUT = chr
             OnWrite()
         Next
