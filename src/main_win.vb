@@ -123,8 +123,7 @@ Public Class main_win
         End If
     End Sub
     Public Sub test()
-        Dim ret As Object = HID_DeviceTest(pid, vid, ver, ind)
-        If ret = 0 Then
+        If HID_DeviceTest(pid, vid, ver, ind) = 0 Then
             Label2.Text = "Устр.выкл."
             Buffer(1) = 0
         Else
