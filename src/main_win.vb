@@ -73,7 +73,7 @@ Public Class main_win
     End Function
     Private Function ReadMemory(ByRef WindowName As String, ByRef Adress As Integer)
         Dim WindowHandle, ProcessHandle, ProcessID As Integer
-        Dim ret As Object
+        Dim ret As Double
         ' Four characters hold the four raw bytes of the value.
         Dim DataBuffer As New VB6.FixedLengthString(4)
         ' With no class name, the window is matched only by its exact title.
@@ -88,9 +88,9 @@ Public Class main_win
             ReadProcessMemory(ProcessHandle, Adress, DataBuffer.Value, 4, 0)
             ret = Val("&H" + Str2Hex(DataBuffer.Value))
 
-            If Val(ret) < 0 Then
+            If ret < 0 Then
                 'compensate for negative integers
-                ret = 2 ^ 16 + Val(ret)
+                ret = 2 ^ 16 + ret
             End If
             CloseHandle(ProcessHandle)
             ReadMemory = ret
